@@ -197,6 +197,7 @@ Partial Class FrontDesk_ProcedureRate
             grdProcedureSearch.RenderControl(hw)
             Response.Output.Write(sw.ToString())
             Response.Flush()
+            Response.SuppressContent = True
             Response.End()
         Catch ex As Exception
             _grenscript.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
