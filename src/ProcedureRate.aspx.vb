@@ -198,7 +198,7 @@ Partial Class FrontDesk_ProcedureRate
             Response.Output.Write(sw.ToString())
             Response.Flush()
             Response.SuppressContent = True
-            Response.End()
+            HttpContext.Current.ApplicationInstance.CompleteRequest()
         Catch ex As Exception
             _grenscript.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try

@@ -10,6 +10,7 @@ Public Class PageTests
     Private ReadOnly _client As New HttpClient()
     Private _response As HttpResponseMessage
     Private _html As String
+    Private ReadOnly _log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "App_Data", "error.log")
 
     ' Opens the page, or posts it back with its hidden state and the given name/value pairs.
     Private Function Send(ParamArray fields() As String) As String
@@ -83,10 +84,12 @@ Public Class PageTests
     <Fact>
     Public Sub ExportDownloadsEveryMatchingRow()
         Send("hidHeight", "4", "btnProcedureSearch", "Search")
+        Dim before As Long = If(File.Exists(_log), New FileInfo(_log).Length, 0)
         Dim xls As String = Send("hidHeight", "4", "__EVENTTARGET", "btnExportExcel")
         Assert.Equal("ProcedureSearchResult.xls", _response.Content.Headers.ContentDisposition.FileName)
         Assert.Equal(13, Codes(xls).Length)
         Assert.DoesNotContain("<form", xls)
+        Assert.DoesNotContain("btnExportExcel", If(File.Exists(_log), File.ReadAllText(_log).Substring(CInt(before)), ""))
     End Sub
 
     <Theory>
@@ -105,11 +108,10 @@ Public Class PageTests
 
     <Fact>
     Public Sub FailedSearchIsLoggedAndReported()
-        Dim log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "App_Data", "error.log")
-        Dim before As Long = If(File.Exists(log), New FileInfo(log).Length, 0)
+        Dim before As Long = If(File.Exists(_log), New FileInfo(_log).Length, 0)
         Dim html As String = Send("hidHeight", "1e10", "btnProcedureSearch", "Search")
         Assert.Contains("ShowError('Warning','Failed to search procedure rates');", html)
-        Assert.Contains("Method : ProcedureSearch", File.ReadAllText(log).Substring(CInt(before)))
+        Assert.Contains("Method : ProcedureSearch", File.ReadAllText(_log).Substring(CInt(before)))
     End Sub
 
 End Class
