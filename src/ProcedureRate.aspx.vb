@@ -8,7 +8,7 @@ Imports System.Web.UI.WebControls
 Partial Class FrontDesk_ProcedureRate
     Inherits System.Web.UI.Page
 
-    Dim _grenscript As New GenFunction
+    Dim _genFunction As New GenFunction
 
     Protected Sub btnProcedureSearch_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProcedureSearch.Click
         grdProcedureSearch.PageIndex = 0
@@ -18,7 +18,7 @@ Partial Class FrontDesk_ProcedureRate
 
     Protected Sub btnexit_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExit.ServerClick
 
-        _grenscript.RunScript(Me, "$('#SearchListDiv').hide();", True)
+        _genFunction.RunScript(Me, "$('#SearchListDiv').hide();", True)
         grdProcedureSearch.DataSource = Nothing
         grdProcedureSearch.DataBind()
         txtPocedure.Value = ""
@@ -62,7 +62,6 @@ Partial Class FrontDesk_ProcedureRate
         Dim dtProcedureDetails As New DataTable
         Dim IPOP As String = ""
         Dim Scheme As String = ""
-        Dim grenscript As New GenFunction()
         Try
 
             If (txtPocedure.Value.Trim().Length > 0) Then
@@ -121,17 +120,17 @@ Partial Class FrontDesk_ProcedureRate
             If IsNothing(dtProcedureDetails) Then
                 grdProcedureSearch.DataSource = Nothing
                 grdProcedureSearch.DataBind()
-                _grenscript.RunScript(Me, "$('#PatientSearch').show();$('#divdemmy').hide();", True)
-                _grenscript.RunScript(Me, "$('#SearchListDiv').hide();", True)
-                _grenscript.RunScript(Me, "ShowError('Warning','No procedures found in a given criteria');", False)
+                _genFunction.RunScript(Me, "$('#PatientSearch').show();$('#divdemmy').hide();", True)
+                _genFunction.RunScript(Me, "$('#SearchListDiv').hide();", True)
+                _genFunction.RunScript(Me, "ShowError('Warning','No procedures found in a given criteria');", False)
                 Return
             End If
             If (dtProcedureDetails.Rows.Count = 0) Then
                 grdProcedureSearch.DataSource = Nothing
                 grdProcedureSearch.DataBind()
-                _grenscript.RunScript(Me, "$('#PatientSearch').show();$('#divdemmy').hide();", True)
-                _grenscript.RunScript(Me, "$('#SearchListDiv').hide();", True)
-                _grenscript.RunScript(Me, "ShowError('Warning','No procedures found in a given criteria');", False)
+                _genFunction.RunScript(Me, "$('#PatientSearch').show();$('#divdemmy').hide();", True)
+                _genFunction.RunScript(Me, "$('#SearchListDiv').hide();", True)
+                _genFunction.RunScript(Me, "ShowError('Warning','No procedures found in a given criteria');", False)
                 Return
             End If
             If Val(hidHeight.Value) > 1 Then
@@ -139,16 +138,16 @@ Partial Class FrontDesk_ProcedureRate
             End If
             grdProcedureSearch.DataSource = dtProcedureDetails
             grdProcedureSearch.DataBind()
-            _grenscript.RunScript(Me, "$('#SearchListDiv').show();", True)
+            _genFunction.RunScript(Me, "$('#SearchListDiv').show();", True)
 
-            _grenscript.RunScript(Me, "$('#PatientSearch').show();$('#divdemmy').show();", True)
+            _genFunction.RunScript(Me, "$('#PatientSearch').show();$('#divdemmy').show();", True)
 
 
 
         Catch ex As Exception
             dtProcedureDetails.Dispose()
-            grenscript.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
-            grenscript.RunScript(Me, "ShowError('Warning','Failed to search procedure rates');", False)
+            _genFunction.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFunction.RunScript(Me, "ShowError('Warning','Failed to search procedure rates');", False)
         End Try
 
     End Sub
@@ -200,12 +199,12 @@ Partial Class FrontDesk_ProcedureRate
             Response.SuppressContent = True
             HttpContext.Current.ApplicationInstance.CompleteRequest()
         Catch ex As Exception
-            _grenscript.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFunction.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
 
     Protected Sub btnClear_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClear.ServerClick
-        _grenscript.RunScript(Me, "$('#SearchListDiv').hide();$('#divdemmy').hide();", True)
+        _genFunction.RunScript(Me, "$('#SearchListDiv').hide();$('#divdemmy').hide();", True)
         grdProcedureSearch.DataSource = Nothing
         grdProcedureSearch.DataBind()
         txtPocedure.Value = ""
@@ -225,7 +224,7 @@ Partial Class FrontDesk_ProcedureRate
         chkOP.Checked = True
         txtPocedure.Focus()
 
-        _grenscript.RunScript(Me, " $('#DivPatInfo').fadeOut(1000);", False)
+        _genFunction.RunScript(Me, " $('#DivPatInfo').fadeOut(1000);", False)
     End Sub
 
     Public Overrides Sub VerifyRenderingInServerForm(ByVal control As System.Web.UI.Control)
