@@ -115,7 +115,6 @@ Partial Class FrontDesk_ProcedureRate
             ElseIf Strings.Right(WhereClause.ToUpper(), 3) = " OR" Then
                 WhereClause = WhereClause.Substring(0, WhereClause.Length - 3)
             End If
-            Dim intNo As New System.Data.DataColumn
             dtProcedureDetails = SettingsBLLIns.GetPRrocedureRateFD(WhereClause, ServiceType, IPOP, Scheme)
             If IsNothing(dtProcedureDetails) Then
                 grdProcedureSearch.DataSource = Nothing
@@ -161,7 +160,7 @@ Partial Class FrontDesk_ProcedureRate
             Dim HospitalBLLIns As New HospitalBLL()
             Dim CreteriaIns As New Criteria()
             HospitalDtoIns = HospitalBLLIns.Retrieve(CreteriaIns)(0)
-            hiddecimalcount.Value = CStr(Convert.ToDecimal(HospitalDtoIns.HospitalDecimal))
+            hiddecimalcount.Value = CStr(HospitalDtoIns.HospitalDecimal)
             Dim litem As New ListItem("--Select--", "")
             dtCategory = SettingsBLLIns.GetProcedureCategory()
             cmbCategory.DataSource = dtCategory
@@ -256,7 +255,6 @@ Partial Class FrontDesk_ProcedureRate
 
             End If
         Catch ex As Exception
-            Dim msg As String = ex.ToString()
         End Try
     End Sub
 
