@@ -158,8 +158,8 @@ Partial Class FrontDesk_ProcedureRate
             Dim dtCategory As DataTable
             Dim HospitalDtoIns As New HospitalDto()
             Dim HospitalBLLIns As New HospitalBLL()
-            Dim CreteriaIns As New Criteria()
-            HospitalDtoIns = HospitalBLLIns.Retrieve(CreteriaIns)(0)
+            Dim CriteriaIns As New Criteria()
+            HospitalDtoIns = HospitalBLLIns.Retrieve(CriteriaIns)(0)
             hiddecimalcount.Value = CStr(HospitalDtoIns.HospitalDecimal)
             Dim litem As New ListItem("--Select--", "")
             dtCategory = SettingsBLLIns.GetProcedureCategory()
